@@ -147,8 +147,8 @@ Module ApplicLib
         On Error Resume Next
         Dim sParts() As String
         On Error Resume Next
-        sParts = sFpath.Split("\"c)
-        ' A path without any "\" returns "", e.g. "C:\a\b.avi" gives "b.avi" but "b.avi" gives "".
+        sParts = sFpath.Split("\"c, IO.Path.DirectorySeparatorChar)
+        ' A path without any separator returns "", e.g. "C:\a\b.avi" gives "b.avi" but "b.avi" gives "".
         If sParts.GetUpperBound(0) > 0 Then
             GetFileNamefromPath = sParts(sParts.GetUpperBound(0))
         Else

@@ -685,7 +685,7 @@ Friend Class frmMain
         picCover.Image = Nothing
 
         ' This is saved by CfgWrite when Exit is pressed.
-        sGloAPPLastRun = Today
+        sGloAPPLastRun = VB6.Format(Today, "yyyymmdd")
         oGloConn.Close()
         Me.Cursor = Cursors.Default
 
@@ -909,9 +909,6 @@ L0:
         oGloConn.ConnectionString = sGloDBConnStr
         oGloConn.Open()
         iGloAPPTotMovies = GetDBValue(oGloConn, "SELECT COUNT(*) FROM Movies")
-        ' LastRun is overwritten with today before the count, so the "new" count compares Modified
-        ' with today rather than the loaded value.
-        sGloAPPLastRun = Today
         iGloAPPNewMovies = GetDBValue(oGloConn, "SELECT COUNT(*) FROM Movies WHERE Modified > " & sGloAPPLastRun & "")
         oGloConn.Close()
 
