@@ -76,7 +76,7 @@ Module ApplicLib
                     System.IO.File.Copy(sCover, sNewCover, True)
                     CreateThumb(sCover, iFilterThumbSize, 0, sNewCover)
                     .lblMovie.Text = oMovies("Title")
-                    .picCover.Image = Image.FromFile(sNewCover)
+                    .picCover.Image = Image.FromFile(sNewCover.Replace("\"c, IO.Path.DirectorySeparatorChar))
                     .Refresh()
                     ' The bar only advances for newly made filter thumbs, so it may stop short of
                     ' the row count.
@@ -109,7 +109,7 @@ Module ApplicLib
         Dim allEncoders As System.Drawing.Imaging.ImageCodecInfo()
         Dim ep As System.Drawing.Imaging.EncoderParameters
 
-        oImg = Image.FromFile(sInImage)
+        oImg = Image.FromFile(sInImage.Replace("\"c, IO.Path.DirectorySeparatorChar))
 
         ' A zero side is derived from the other, keeping the aspect ratio: width 100 on a 400x600
         ' cover gives height 100*600/400 = 150. With neither or both sides set, the original size
@@ -140,7 +140,7 @@ Module ApplicLib
         ' Encoder quality 100 is the highest JPEG quality setting.
         ep.Param(0) = New System.Drawing.Imaging.EncoderParameter(System.Drawing.Imaging.Encoder.Quality, 100L)
 
-        oNewImg.Save(sOutImage, allEncoders(1), ep)
+        oNewImg.Save(sOutImage.Replace("\"c, IO.Path.DirectorySeparatorChar), allEncoders(1), ep)
     End Function
 
     Public Function GetFileNamefromPath(ByVal sFpath As String) As String
@@ -424,9 +424,11 @@ Module ApplicLib
     Public Function ParseStudio(ByRef sStudio As String) As String
         On Error Resume Next
         ParseStudio = ""
-        ' Studio names longer than 50 characters are cut to 50 and marked.
+        ' Studio names longer than 50 characters are cut to 50 and marked; shorter ones stay as they are.
         If Len(sStudio) > 50 Then
             ParseStudio = Left(sStudio, 50) & "...(cut)"
+        Else
+            ParseStudio = sStudio
         End If
     End Function
 

@@ -587,7 +587,7 @@ Friend Class frmMain
             ' The title and cover preview show progress and play no part in the export.
             lblMovie.Text = oReader.Item("Title")
             If System.IO.File.Exists(sGloAPPExportPath & "\MediaPortal\thumbs\" & VB6.Format(oReader.Item("MovieID"), "0000000000") & "f.jpg") Then
-                picCover.Image = System.Drawing.Bitmap.FromFile(sGloAPPExportPath & "\MediaPortal\thumbs\" & VB6.Format(oReader.Item("MovieID"), "0000000000") & "f.jpg")
+                picCover.Image = System.Drawing.Bitmap.FromFile((sGloAPPExportPath & "\MediaPortal\thumbs\" & VB6.Format(oReader.Item("MovieID"), "0000000000") & "f.jpg").Replace("\"c, IO.Path.DirectorySeparatorChar))
             Else
                 picCover.Image = Nothing
             End If
@@ -666,7 +666,7 @@ Friend Class frmMain
 
                 lblMovie.Text = oReader.Item("Name")
                 If System.IO.File.Exists(sGloAPPExportPath & "\MediaPortal\photos\" & VB6.Format(oReader.Item("ActorID"), "0000000000") & ".jpg") Then
-                    picCover.Image = System.Drawing.Bitmap.FromFile(sGloAPPExportPath & "\MediaPortal\photos\" & VB6.Format(oReader.Item("ActorID"), "0000000000") & ".jpg")
+                    picCover.Image = System.Drawing.Bitmap.FromFile((sGloAPPExportPath & "\MediaPortal\photos\" & VB6.Format(oReader.Item("ActorID"), "0000000000") & ".jpg").Replace("\"c, IO.Path.DirectorySeparatorChar))
                 Else
                     picCover.Image = Nothing
                 End If
