@@ -2,7 +2,6 @@
 ' members the program calls. The SQL goes to SQLite through Mono.Data.Sqlite, so the *.mdb a user
 ' picks is a SQLite file laid out as EMMDatabase.sql beside this file. Compiled in only off Windows,
 ' where it shadows System.Data's own OleDb types.
-Imports Mono.Data.Sqlite
 
 Namespace Global.System.Data.OleDb
 
