@@ -900,6 +900,12 @@ L0:
         ListBox1.Items.Add("Error!" & vbCrLf & Err.Description)
     End Sub
 
+    Private Sub cmbTemplates_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbTemplates.SelectedValueChanged
+        On Error Resume Next
+
+        sGloAPPLastTemplate = cmbTemplates.Text
+    End Sub
+
     Private Sub cmdEMMDbConnect_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdEMMDbConnect.Click
         On Error Resume Next
 

@@ -71,13 +71,15 @@ Public Class SettingsTests
     Public Sub ExitWritesTheSettingsBack()
         Dim sDBPath As String = NewFolder()
         NewDatabase(sDBPath, "Movies.mdb")
-        WriteIni("; kept", "[Other]", "Keep=1", "[EMM]", "DBPath=" & sDBPath, "[General]", "LastEMMDB=", "FilterThumbSize=100")
+        WriteIni("; kept", "[Other]", "Keep=1", "[EMM]", "DBPath=" & sDBPath, "[General]", "LastEMMDB=", "LastTemplate=Default", "FilterThumbSize=100")
+        IO.Directory.CreateDirectory(IO.Path.Combine(sAppPath, "Templates", "Other"))
         Dim oForm As frmMain = Nothing
         Dim oTimer As New Timer With {.Interval = 200}
         AddHandler oTimer.Tick, Sub()
                                     oTimer.Stop()
                                     oForm = Global.PopCornMoviePortal.My.MyProject.Forms.frmMain
                                     oForm.cmbEMMDB.SelectedIndex = 0
+                                    oForm.cmbTemplates.SelectedIndex = oForm.cmbTemplates.FindStringExact("Other")
                                     ApplicLib.iCfgFThumbSize = 140
                                     oForm.cmdExit.PerformClick()
                                 End Sub
@@ -86,11 +88,16 @@ Public Class SettingsTests
 
         ' As the program starts: the application class hands the form to the framework, and Exit
         ' ends it.
-        Global.PopCornMoviePortal.My.MyProject.Application.Run({})
+        Try
+            Global.PopCornMoviePortal.My.MyProject.Application.Run({})
+        Finally
+            IO.Directory.Delete(IO.Path.Combine(sAppPath, "Templates", "Other"))
+        End Try
 
         Assert.True(oForm.IsDisposed)
         Dim oIni As New IniFile(ApplicLib.oGloCfgIni.FileName)
         Assert.Equal("Movies.mdb", oIni.GetString("General", "LastEMMDB", ""))
+        Assert.Equal("Other", oIni.GetString("General", "LastTemplate", ""))
         Assert.Equal(140, oIni.GetInteger("General", "FilterThumbSize", 0))
         Assert.Equal(200, oIni.GetInteger("General", "DetailThumbSize", 0))
         Assert.Equal("file:///nmt/Movies", oIni.GetString("Popcorn", "NMTLink1", ""))
