@@ -141,6 +141,9 @@ Module ApplicLib
         ep.Param(0) = New System.Drawing.Imaging.EncoderParameter(System.Drawing.Imaging.Encoder.Quality, 100L)
 
         oNewImg.Save(sOutImage.Replace("\"c, IO.Path.DirectorySeparatorChar), allEncoders(1), ep)
+        oGrap.Dispose()
+        oNewImg.Dispose()
+        oImg.Dispose()
     End Function
 
     Public Function GetFileNamefromPath(ByVal sFpath As String) As String
@@ -220,7 +223,7 @@ Module ApplicLib
         End If
 
         sNewPhoto = ""
-        If sActorWebID <> "" And UCase(sRetData) = "PHOTO" Then
+        If sActorWebID <> "" And (UCase(sRetData) = "PHOTO" Or UCase(sRetData) = "ID") Then
             'cerca Photo da exportare
             If Right(sActorWebID, 1) = "#" Then
                 sActorWebID = Left(sActorWebID, Len(sActorWebID) - 1)
@@ -515,10 +518,12 @@ Module ApplicLib
         Dim oStream As Integer
         Dim oStream2 As Integer
         Dim sLine As String
-        Dim iPos As Short
+        Dim iPos As Integer
 
         oStream = FreeFile()
         FileOpen(oStream, sInFile, OpenMode.Input)
+        ' A template that can't be opened writes no page.
+        If Err.Number <> 0 Then Exit Sub
         oStream2 = FreeFile()
         FileOpen(oStream2, sOutFile, OpenMode.Output)
 

@@ -78,9 +78,10 @@ Friend Class frmMain
 
         Dim iTag As Short
 
-        On Error Resume Next
+        ' An error while the folders are rebuilt or the database is opened stops the sync at L0.
+        On Error GoTo L0
 
-        ' ListBox1 collects error messages from the database selection handler.
+        ' ListBox1 collects error messages from the database selection handler and from Sync.
         ListBox1.Items.Clear()
         ListBox1.Visible = True
         Me.Cursor = Cursors.WaitCursor
@@ -131,6 +132,7 @@ Friend Class frmMain
         oGloConn.ConnectionString = sGloDBConnStr
         oGloConn.Open()
         oGloCmd.Connection = oGloConn
+        On Error Resume Next
 
         'Create thumbnails
         CreateAllThumbs(txtFThumbSize.Value, txtDThumbSize.Value)
@@ -157,7 +159,7 @@ Friend Class frmMain
         'Genre
         sHtml = "Genre: "
         ' Empty genres are not linked here, but the genre page loop below groups all values.
-        oGloCmd.CommandText = "SELECT UCASE(Genre), COUNT(*) FROM Movies WHERE Genre<>'' AND Genre <> NULL GROUP BY UCASE(Genre) ORDER BY UCASE(Genre)"
+        oGloCmd.CommandText = "SELECT UCASE(Genre), COUNT(*) FROM Movies WHERE Genre<>'' AND Genre IS NOT NULL GROUP BY UCASE(Genre) ORDER BY UCASE(Genre)"
         oReader = oGloCmd.ExecuteReader
         Do While oReader.Read
             sHtml = sHtml & "<a href=""Filter_GENRE_" & oReader.Item(0) & ".htm"">" & oReader.Item(0) & "</a> - "
@@ -189,7 +191,7 @@ Friend Class frmMain
 
         'Format (media)
         sHtml = "Media: "
-        oGloCmd.CommandText = "SELECT UCASE(Codec), COUNT(*) FROM Movies WHERE Codec<>'' AND Codec <> NULL GROUP BY UCASE(Codec) ORDER BY UCASE(Codec)"
+        oGloCmd.CommandText = "SELECT UCASE(Codec), COUNT(*) FROM Movies WHERE Codec<>'' AND Codec IS NOT NULL GROUP BY UCASE(Codec) ORDER BY UCASE(Codec)"
         oReader = oGloCmd.ExecuteReader
         Do While oReader.Read
             ' Only the first 7 characters of the codec go into the file name, and the format page
@@ -688,7 +690,11 @@ Friend Class frmMain
         sGloAPPLastRun = VB6.Format(Today, "yyyymmdd")
         oGloConn.Close()
         Me.Cursor = Cursors.Default
+        Exit Sub
 
+L0:
+        ListBox1.Items.Add("Error!" & vbCrLf & Err.Description)
+        Me.Cursor = Cursors.Default
     End Sub
 
     ''' <summary>
@@ -715,7 +721,7 @@ Friend Class frmMain
             iTotal = iTotal + 1
             ' Paths are relative to MediaPortal, where the filter pages live, and they point into
             ' movies and thumbs.
-            sReturn = sReturn & "<a id=""thumbimage"" href=""movies/Detail_" & oReader.Item("MovieID") & ".htm"" title=""" & oReader.Item("Title") & """> " & "<img src=""thumbs/" & VB6.Format(oReader.Item("MovieID"), "0000000000") & "f.jpg"">" & " </a>"
+            sReturn = sReturn & "<a id=""thumbimage"" href=""movies/Detail_" & oReader.Item("MovieID") & ".htm"" title=""" & Replace(oReader.Item("Title") & "", """", "&quot;") & """> " & "<img src=""thumbs/" & VB6.Format(oReader.Item("MovieID"), "0000000000") & "f.jpg"">" & " </a>"
         Loop
         oReader.Close()
         iRetNum = iTotal

@@ -69,6 +69,8 @@ Public Class SyncTests
         Next
         Assert.Equal("1", Listed("Filter_FORMAT_XVID.htm"))
         Assert.Contains("<h1>All Movies (3 of 3)</h1>", Page("Filter_ALPHA_ALL.htm"))
+        Assert.Contains("Genre: <a href=""Filter_GENRE_HORROR.htm"">HORROR</a> - <a href=""Filter_GENRE_SCI-FI.htm"">SCI-FI</a> - ", Page("Filter_ALPHA_ALL.htm"))
+        Assert.Contains("Media: <a href=""Filter_FORMAT_H264.htm"">H264</a> - <a href=""Filter_FORMAT_XVID.htm"">XVID</a> - ", Page("Filter_ALPHA_ALL.htm"))
         Dim sIndex As String = IO.File.ReadAllText(IO.Path.Combine(sAppPath, "Export", "index.htm"))
         Assert.Contains("<a href=""MediaPortal/Filter_ALPHA_ALL.htm"">All</a>", sIndex)
         Assert.Contains("<img src=""MediaPortal/thumbs/0000000001f.jpg"">", sIndex)
@@ -112,6 +114,12 @@ Public Class SyncTests
         oForm.cmbTemplates.SelectedIndex = -1
         Assert.Equal({"No Html Teplate selected."}, AnswerDialogs(AddressOf oForm.cmdSync.PerformClick))
         Assert.False(IO.Directory.Exists(sExport))
+
+        ' A database that can't be opened stops the sync with its error, not "All Done!".
+        oForm = ShowForm()
+        IO.File.Delete(IO.Path.Combine(ApplicLib.sGloEMMDBPath, "Movies.mdb"))
+        Assert.Empty(AnswerDialogs(AddressOf oForm.cmdSync.PerformClick))
+        Assert.StartsWith("Error!", CStr(oForm.ListBox1.Items(0)))
     End Sub
 
     <Fact>
@@ -141,6 +149,14 @@ Public Class SyncTests
         ' Entries under 19 characters, and lists under 10, give "".
         Assert.Equal("", ApplicLib.String2Actor(sActors, 3, "NAME"))
         Assert.Equal("", ApplicLib.String2Actor("§Ann|Bo§", 1, "NAME"))
+
+        ' "ID" looks the actor up by the web id.
+        Dim sDB As String = NewDatabase(NewFolder(), "Movies.mdb")
+        AddRow(sDB, "Actors", "ActorID", 7, "Name", "Sigourney Weaver", "Web_ID", "nm0000244")
+        ApplicLib.oGloConn.ConnectionString = "Data Source=" & sDB
+        ApplicLib.oGloConn.Open()
+        Assert.Equal("7", ApplicLib.String2Actor(sActors, 1, "ID"))
+        ApplicLib.oGloConn.Close()
     End Sub
 
     <Fact>
@@ -153,6 +169,18 @@ Public Class SyncTests
         ApplicLib.GenerateHtmlPage(IO.Path.Combine(sFolder, "in.htm"), tTags, IO.Path.Combine(sFolder, "out.htm"))
 
         Assert.Equal({"[_T_] and [_T_]", "u"}, IO.File.ReadAllLines(IO.Path.Combine(sFolder, "out.htm")))
+
+        ' A template that can't be opened, with an output that can't be written, and tags past
+        ' the 32767th character of a line, end.
+        Dim sLong As String = String.Concat(Enumerable.Repeat("_T_ ", 9000))
+        IO.File.WriteAllText(IO.Path.Combine(sFolder, "long.htm"), sLong)
+        Dim oThread As New Threading.Thread(Sub()
+                                                ApplicLib.GenerateHtmlPage(IO.Path.Combine(sFolder, "missing.htm"), tTags, IO.Path.Combine(sFolder, "missing", "out.htm"))
+                                                ApplicLib.GenerateHtmlPage(IO.Path.Combine(sFolder, "long.htm"), tTags, IO.Path.Combine(sFolder, "long.out"))
+                                            End Sub) With {.IsBackground = True}
+        oThread.Start()
+        Assert.True(oThread.Join(10000))
+        Assert.Equal(sLong.Replace("_T_", "[_T_]"), IO.File.ReadAllLines(IO.Path.Combine(sFolder, "long.out"))(0))
     End Sub
 
     <Fact>
