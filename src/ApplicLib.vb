@@ -149,7 +149,6 @@ Module ApplicLib
     Public Function GetFileNamefromPath(ByVal sFpath As String) As String
         On Error Resume Next
         Dim sParts() As String
-        On Error Resume Next
         sParts = sFpath.Split("\"c, IO.Path.DirectorySeparatorChar)
         ' A path without any separator returns "", e.g. "C:\a\b.avi" gives "b.avi" but "b.avi" gives "".
         If sParts.GetUpperBound(0) > 0 Then
@@ -308,7 +307,6 @@ Module ApplicLib
         On Error Resume Next
         Dim sMonth As String
         Dim sDate As String
-        On Error Resume Next
         sDate = CStr(lnum)
         If Len(sDate) = 8 Then
             sMonth = Mid(sDate, 5, 2)
@@ -363,7 +361,6 @@ Module ApplicLib
     ''' Length is in minutes: "135" gives "2 h 15 min". Non-numeric text becomes 0 and gives "".
     ''' </summary>
     Public Function ParseLenght(ByRef sLenght As String) As String
-        On Error Resume Next
         On Error Resume Next
         Dim lLenght As Integer
 
@@ -553,7 +550,6 @@ Module ApplicLib
     End Sub
 
     Public Sub copyDirectory(ByVal sSrc As String, ByVal sPattern As String, ByVal sDst As String)
-        On Error Resume Next
         On Error Resume Next
         ' Ensures a trailing separator so file names can be appended directly.
         If sDst(sDst.Length - 1) <> IO.Path.DirectorySeparatorChar Then

@@ -881,9 +881,7 @@ L0:
     End Sub
 
     Private Sub cmbEMMDB_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbEMMDB.SelectedValueChanged
-        On Error Resume Next
-        ' This replaces the Resume Next above, so errors in this handler jump to L0 and are listed
-        ' in ListBox1.
+        ' Errors in this handler jump to L0 and are listed in ListBox1.
         On Error GoTo L0
 
         If cmbEMMDB.SelectedIndex = -1 Then
