@@ -6,8 +6,7 @@ Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 Friend Class frmMain
 	Inherits System.Windows.Forms.Form
     Private Sub frmMain_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
-        Dim _iLastIndex As Short
-        Dim MyFile As String
+        Dim iLastIndex As Short
         Dim sSource As String
         On Error Resume Next
 
@@ -32,18 +31,16 @@ Friend Class frmMain
         'populate the combobox
         If sGloAPPTemplatesPath <> "" And System.IO.Directory.Exists(sGloAPPTemplatesPath) Then
             For Each sSource In System.IO.Directory.GetDirectories(sGloAPPTemplatesPath)
-                MyFile = sSource
-                MyFile = GetFileNamefromPath((MyFile))
-                cmbTemplates.Items.Add(MyFile)
+                cmbTemplates.Items.Add(GetFileNamefromPath(sSource))
             Next sSource
         End If
 
         If cmbTemplates.Items.Count > 0 Then
             ' If the saved template no longer matches a folder name, the first template is
             ' selected.
-            _iLastIndex = cmbTemplates.FindStringExact(sGloAPPLastTemplate)
-            If _iLastIndex <> -1 Then
-                cmbTemplates.SelectedIndex = _iLastIndex
+            iLastIndex = cmbTemplates.FindStringExact(sGloAPPLastTemplate)
+            If iLastIndex <> -1 Then
+                cmbTemplates.SelectedIndex = iLastIndex
             Else
                 cmbTemplates.SelectedIndex = 0
             End If
@@ -765,7 +762,6 @@ L0:
     ''' leaves nothing selected.
     ''' </summary>
     Private Sub InitEMMDBCombo()
-        Dim MyFile As String
         Dim sSource As String
         On Error Resume Next
 
@@ -781,9 +777,7 @@ L0:
         If sGloEMMDBPath <> "" And System.IO.Directory.Exists(sGloEMMDBPath) Then
             ' Only files ending in .mdb are offered.
             For Each sSource In System.IO.Directory.GetFileSystemEntries(sGloEMMDBPath, "*.mdb")
-                MyFile = sSource
-                MyFile = GetFileNamefromPath((MyFile))
-                cmbEMMDB.Items.Add(MyFile)
+                cmbEMMDB.Items.Add(GetFileNamefromPath(sSource))
             Next sSource
         End If
 
