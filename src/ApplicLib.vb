@@ -278,7 +278,7 @@ Module ApplicLib
         End If
     End Function
 
-    Public Function GetDBValue(ByVal oDBConn As OleDbConnection, ByVal sSQL As String) As Microsoft.VisualBasic.VariantType
+    Public Function GetDBValue(ByVal oDBConn As OleDbConnection, ByVal sSQL As String) As Integer
         On Error Resume Next
         Dim oComm As New OleDbCommand
         If oDBConn.State = ConnectionState.Open Then
