@@ -512,20 +512,20 @@ Module ApplicLib
     Public Sub GenerateHtmlPage(ByRef sInFile As String, ByRef tHtmlTags() As dHtmlTag, ByRef sOutFile As String)
         On Error Resume Next
         Dim i As Short
-        Dim oStream As Integer
-        Dim oStream2 As Integer
+        Dim iInFile As Integer
+        Dim iOutFile As Integer
         Dim sLine As String
         Dim iPos As Integer
 
-        oStream = FreeFile()
-        FileOpen(oStream, sInFile, OpenMode.Input)
+        iInFile = FreeFile()
+        FileOpen(iInFile, sInFile, OpenMode.Input)
         ' A template that can't be opened writes no page.
         If Err.Number <> 0 Then Exit Sub
-        oStream2 = FreeFile()
-        FileOpen(oStream2, sOutFile, OpenMode.Output)
+        iOutFile = FreeFile()
+        FileOpen(iOutFile, sOutFile, OpenMode.Output)
 
-        While Not EOF(oStream)
-            sLine = LineInput(oStream)
+        While Not EOF(iInFile)
+            sLine = LineInput(iInFile)
             ' Tags are applied in array order, so a later tag also matches text that an earlier
             ' replacement inserted.
             For i = 0 To UBound(tHtmlTags)
@@ -542,11 +542,11 @@ Module ApplicLib
                     End While
                 End If
             Next i
-            PrintLine(oStream2, sLine)
+            PrintLine(iOutFile, sLine)
         End While
 
-        FileClose(oStream2)
-        FileClose(oStream)
+        FileClose(iOutFile)
+        FileClose(iInFile)
     End Sub
 
     Public Sub copyDirectory(ByVal sSrc As String, ByVal sPattern As String, ByVal sDst As String)
