@@ -15,7 +15,7 @@ Friend Class frmMain
         ' The program stops at once when the configuration file is missing, because every setting
         ' comes from it.
         If Not System.IO.File.Exists(oGloCfgIni.FileName) Then
-            MsgBox(("No " & oGloCfgIni.FileName & " configuration file found in the Application directory."), MsgBoxStyle.Critical + MsgBoxStyle.OKOnly, "PopCornMoviePortal")
+            MsgBox("No " & oGloCfgIni.FileName & " configuration file found in the Application directory.", MsgBoxStyle.Critical + MsgBoxStyle.OKOnly, "PopCornMoviePortal")
             End
         End If
 
